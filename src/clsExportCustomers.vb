@@ -81,7 +81,7 @@ Public Class clsExportCustomers
             ' identification and also becomes the prefix of the numbers written back.
             Me.ID_HEADER = CType(UCase(clCommon.GetReg(sProfile & "MYOB", "id_header", "W")), String)
             tid_field_number = CType(clCommon.GetReg("EXPORTCUSTOMERS", "custom_text_box", 1), Integer)
-            sync_multiple_card_matches = CType(clCommon.GetReg(sProfile & "ExportCustomers", "match_by_email", ""), Boolean)
+            sync_multiple_card_matches = CType(clCommon.GetReg("ExportCustomers", "match_by_email", False.ToString()), Boolean)
 
             Dim bolSucceeded As Boolean = True
             Dim MYOBConn As New USDBTransfer.Common.clsMYOBConnection
@@ -142,7 +142,7 @@ Public Class clsExportCustomers
                         .RecordID = rstRecordset.Fields("CardRecordID").Value.ToString
                         ' Zero-pads the store id to seven digits, so NewID 42 with header "W"
                         ' gives "W0000042". Only the last seven digits are kept.
-                        .CardNumber = Me.ID_HEADER & Right("0000000" & NewID, 7)
+                        .CardID = Me.ID_HEADER & Right("0000000" & NewID, 7)
 
                         ' A card showing "*None" has no identification to keep, so it goes
                         ' straight to the plain store below.
