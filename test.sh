@@ -21,4 +21,6 @@ PGPASSWORD=myob psql -q -v ON_ERROR_STOP=1 -h localhost -U myob -d myob -f stubs
 dotnet build tests/Tests.vbproj
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 # The tests write settings, so they get a home of their own.
-HOME=$(mktemp -d) xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll
+home=$(mktemp -d)
+trap 'rm -rf "$home"' EXIT
+HOME=$home xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll

@@ -10,6 +10,8 @@ Public Module Program
     Private ReadOnly clCommon As New USCommon.clsUSCommon(True)
 
     Function Main(ByVal args As String()) As Integer
+        ' Like the host, reports what the plug-in's screen throws and carries on.
+        AddHandler Application.ThreadException, Sub(sender, e) MessageBox.Show(e.Exception.Message, "ExportCustomers")
         Select Case If(args.Length > 0, args(0), "")
             Case "run"
                 Dim transfer As New clsExportCustomers

@@ -92,6 +92,7 @@ Public Class OptionsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         form.Dispose()
+        If Directory.Exists(sFolder) Then Directory.Delete(sFolder, True)
     End Sub
 
 End Class
