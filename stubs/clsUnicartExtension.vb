@@ -16,7 +16,7 @@ Namespace USDBTransfer
             InvalidVersion
         End Enum
 
-        ''' <summary>This machine's id: a hash of its name, user-independent and the same on every call.</summary>
+        ''' <summary>This machine's id: a hash of its name and processor count, the same on every call.</summary>
         Public Function getHardwareID() As String
             Using md5Hash As MD5 = MD5.Create()
                 Dim bytHash As Byte() = md5Hash.ComputeHash(Encoding.UTF8.GetBytes(Environment.MachineName & "|" & Environment.ProcessorCount))
