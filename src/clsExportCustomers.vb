@@ -136,8 +136,6 @@ Public Class clsExportCustomers
                     bolSucceeded = False
                     FailedCount += 1 'increment the number of failed records
                 Else
-                    SucceededCount += 1 'increment the number of successful records
-
                     With MYOBCustomerCard
                         .RecordID = rstRecordset.Fields("CardRecordID").Value.ToString
                         ' Zero-pads the store id to seven digits, so NewID 42 with header "W"
@@ -160,6 +158,8 @@ Public Class clsExportCustomers
                                 GoTo Continue_Line 'avoid double counting of the succeed/fail counter
                             Catch ex As Exception
                                 Me._LogErrors.AddGenericError(ex, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, USDBTransfer.ErrorSeverity.Minor, .RecordID & ", " & rstRecordset.Fields("CardIdentification").Value.ToString & ": Unable to save the existing id to the custom text field", "")
+                                bolSucceeded = False
+                                FailedCount += 1 'increment the number of failed records
                                 GoTo Continue_Line 'avoid double counting of the succeed/fail counter
                             End Try
                         End If
@@ -175,8 +175,8 @@ Continue_Line:
                     End With
                 End If
 
-                FormProgressBar.Increment(1)
-                pwProgressWindow.ProcessTask.Text = "Adding MYOB customers to the website... (" & FormProgressBar.Value & " of " & FormProgressBar.Maximum & "), Succeeded: " & SucceededCount & ", Failed: " & FailedCount
+                pwProgressWindow.ProcessTaskProgressBar.Increment(1)
+                pwProgressWindow.ProcessTask.Text = "Adding MYOB customers to the website... (" & pwProgressWindow.ProcessTaskProgressBar.Value & " of " & pwProgressWindow.ProcessTaskProgressBar.Maximum & "), Succeeded: " & SucceededCount & ", Failed: " & FailedCount
                 Application.DoEvents()
                 rstRecordset.MoveNext()
             Loop
@@ -258,12 +258,11 @@ Continue_Line:
                 If .firstname.Trim.Length = 0 Then .firstname = sFirstNamePlaceholder
 
                 .lastname = rstRecordset.Fields("LastName").Value.ToString()
-                ' Both ids must be numeric strings. Otherwise CInt throws, and the outer Catch
-                ' returns 0 for this card.
-                .store_id = CInt(MAGENTO_STORE_ID)
-                If Not IsNumeric(.store_id) Then .store_id = 1
-                .website_id = CInt(MAGENTO_WEBSITE_ID)
-                If Not IsNumeric(.website_id) Then .website_id = 1
+                ' An id that is not numeric, such as the website default "base", becomes 1.
+                .store_id = 1
+                If IsNumeric(MAGENTO_STORE_ID) Then .store_id = CInt(MAGENTO_STORE_ID)
+                .website_id = 1
+                If IsNumeric(MAGENTO_WEBSITE_ID) Then .website_id = CInt(MAGENTO_WEBSITE_ID)
             End With
 
             ' A positive id means the customer exists in the store. Any address problem after
@@ -371,18 +370,18 @@ Continue_Line:
 
 
             Do While rstRecordset.EOF = False
-                ' Compared without case anywhere in the list. A card whose e-mail is found
-                ' there is counted as failed and is never matched, because the right card
-                ' cannot be chosen.
-                If InStr(duplicated_emails, rstRecordset.Fields("Email").Value.ToString, CompareMethod.Text) <> 0 Then
+                ' Compared without case with each whole entry of the list. A card whose
+                ' e-mail is found there is counted as failed and is never matched, because
+                ' the right card cannot be chosen.
+                If InStr(duplicated_emails, ";" & rstRecordset.Fields("Email").Value.ToString & ";", CompareMethod.Text) <> 0 Then
                     FailedCount += 1
                     Me._LogErrors.AddGenericError(Nothing, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, USDBTransfer.ErrorSeverity.Minor, "Can't sync Customer " & rstRecordset.Fields("Name").Value.ToString & ":" & rstRecordset.Fields("CardRecordId").Value.ToString & ", there are more than one cards in MYOB using this email address (" & rstRecordset.Fields("Email").Value.ToString & ") so I couldn't match it.", "")
                     GoodToSync = False
                 Else
                     For Each mgCustomer In mgCustomers
-                        ' Looks for the store e-mail inside the card's e-mail, ignoring case
+                        ' Compares the store e-mail with the card's e-mail, ignoring case
                         ' and surrounding spaces. The first store customer found wins.
-                        If InStr(rstRecordset.Fields("email").Value.ToString.ToUpper.Trim, mgCustomer.email.Trim.ToUpper, CompareMethod.Text) <> 0 Then
+                        If rstRecordset.Fields("email").Value.ToString.ToUpper.Trim = mgCustomer.email.Trim.ToUpper Then
                             With MyCustomerCard
                                 .RecordID = rstRecordset.Fields("CardRecordID").Value.ToString
                                 'store the magento customer number in the card identifier
@@ -405,6 +404,7 @@ Continue_Line:
 
                                     Catch ex As Exception
                                         Me._LogErrors.AddGenericError(ex, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, USDBTransfer.ErrorSeverity.Minor, .RecordID & ", " & rstRecordset.Fields("CardIdentification").Value.ToString & ": Unable to save the existing id to the custom text field", "")
+                                        GoodToSync = False
                                         FailedCount += 1
                                         GoTo Next_Record 'avoid double counting of the succeed/fail counter
                                     End Try

@@ -13,6 +13,7 @@ Public Class MYOBCardsTests
         Cards.Add(2, "*None", "ann@example.com")
         Cards.Add(3, "W0000009", "carl@example.com")
         Cards.Add(4, "C004", "dora@example.com")
+        Cards.Add(5, "C005", "joann@example.com")
         Dim bolNoRecords As Boolean
 
         Assert.True(New TestExport().Sync(bolNoRecords))
@@ -24,6 +25,7 @@ Public Class MYOBCardsTests
         Assert.Equal("", Cards.Read(2)("CustomField2"))
         Assert.Equal("W0000009", Cards.Read(3)("CardIdentification"))
         Assert.Equal("C004", Cards.Read(4)("CardIdentification"))
+        Assert.Equal("C005", Cards.Read(5)("CardIdentification"))
     End Sub
 
     <Fact>
@@ -31,11 +33,14 @@ Public Class MYOBCardsTests
         UnifiedMagento.Tables.Customer.Create("", "", New UnifiedShoppingCarts.Magento.V2.MGCustomer.MGCustomerObject With {.email = "ann@example.com", .website_id = 1})
         Cards.Add(1, "C001", "ann@example.com")
         Cards.Add(2, "C002", "ann@example.com", sInactive:="Y")
+        UnifiedMagento.Tables.Customer.Create("", "", New UnifiedShoppingCarts.Magento.V2.MGCustomer.MGCustomerObject With {.email = "n@example.com", .website_id = 1})
+        Cards.Add(3, "C003", "n@example.com")
         Dim export As New TestExport
 
         Assert.False(export.Sync(False))
 
         Assert.Equal("C001", Cards.Read(1)("CardIdentification"))
+        Assert.Equal("W0000002", Cards.Read(3)("CardIdentification"))
         Assert.Contains("more than one cards in MYOB using this email address (ann@example.com)", export.LogErrors.ToString)
     End Sub
 

@@ -14,6 +14,7 @@ Public Class StoreTests
         Cards.Exec("UPDATE MYOB.Customers SET IsIndividual = 'N', FirstName = '', LastName = 'Acme Pty' WHERE CardRecordID = 7")
         Cards.Exec("UPDATE MYOB.Address SET StreetLine1 = '1 Main St', City = 'Perth', State = 'WA', Postcode = '6000', Phone1 = '555' WHERE CardRecordID = 7")
         Dim export As New TestExport
+        export.MAGENTO_WEBSITE_ID = "base" ' RunFunction's default when the setting is unset
 
         Assert.Equal(1, export.Export(7))
 
