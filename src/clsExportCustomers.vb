@@ -66,20 +66,19 @@ Public Class clsExportCustomers
                     Me._LogErrors.AddGenericError(Nothing, Me.GetType.Name, System.Reflection.MethodBase.GetCurrentMethod.Name, USDBTransfer.ErrorSeverity.Critical, "Running extension (ExportCustomers) as a trial." & vbCrLf &
                         "For a full version please contact Contoso Software (support@contoso.example)", "")
             End Select
-            Dim IDHeader As String
             Dim sync_multiple_card_matches As Boolean
             Dim tid_field_number As Integer
 
             Me.NoRecordsFound = False
-            Me.MAGENTO_WEBSITE_ID = CType(clCommon.GetReg(sProfile & "Cart", "mg_website_id", "base"), String)
+            Me.MAGENTO_WEBSITE_ID = clCommon.GetReg(sProfile & "Cart", "mg_website_id", "base")
 
             ' Every "1." is removed, so the default "1.6" becomes "6".
             Me.MAGENTO_VERSION = clCommon.GetReg(sProfile & "Cart", "magento_version", "1.6").ToString.Replace("1.", "")
-            Me.MAGENTO_STORE_ID = CType(clCommon.GetReg(sProfile & "Cart", "mg_store_id", "1"), String)
-            Me.VENDOR_COUNTRY = CType(clCommon.GetReg(sProfile & "General", "vendor_country", ""), String)
+            Me.MAGENTO_STORE_ID = clCommon.GetReg(sProfile & "Cart", "mg_store_id", "1")
+            Me.VENDOR_COUNTRY = clCommon.GetReg(sProfile & "General", "vendor_country", "")
             ' Upper-cased here because it is compared with the first character of the card
             ' identification and also becomes the prefix of the numbers written back.
-            Me.ID_HEADER = CType(UCase(clCommon.GetReg(sProfile & "MYOB", "id_header", "W")), String)
+            Me.ID_HEADER = UCase(clCommon.GetReg(sProfile & "MYOB", "id_header", "W"))
             tid_field_number = CType(clCommon.GetReg("EXPORTCUSTOMERS", "custom_text_box", 1), Integer)
             sync_multiple_card_matches = CType(clCommon.GetReg("ExportCustomers", "match_by_email", False.ToString()), Boolean)
 
@@ -89,7 +88,6 @@ Public Class clsExportCustomers
 
             Dim SucceededCount As Integer = 0
             Dim FailedCount As Integer = 0
-            Dim SkippedCount As Integer = 0 'added to prevent the counts adding up to > than the total (skipped matched)
             Dim NewID As Integer = 0
 
             ' Matching runs first so that cards it links get the ID_HEADER prefix. The export
@@ -210,7 +208,7 @@ Continue_Line:
             ' profile.
             bExportAddress = CType(clCommon.GetReg("ExportCustomers", "export_addresses", False.ToString()), Boolean)
             bSubscribeProspects = CType(clCommon.GetReg("ExportCustomers", "subscribe_to_list", False.ToString()), Boolean)
-            sFirstNamePlaceholder = CType(clCommon.GetReg("ExportCustomers", "first_name_placeholder", "n/a"), String)
+            sFirstNamePlaceholder = clCommon.GetReg("ExportCustomers", "first_name_placeholder", "n/a")
 
             ' Keeps the first name from ever being empty, because the store requires one.
             If sFirstNamePlaceholder.Trim = "" Then sFirstNamePlaceholder = "n/a"
@@ -220,12 +218,11 @@ Continue_Line:
             End If
 
             Dim strCountryID As String = ""
-            Dim bolDefault As Boolean = False
 
             'Check if the country list array is set up, if not add it
             If Me.nvcCountryList Is Nothing Then
                 Me.nvcCountryList = New System.Collections.Specialized.NameValueCollection
-                Dim objCountry As New UnifiedMagento.Tables.DirectoryCountry
+                Dim objCountry As UnifiedMagento.Tables.DirectoryCountry
                 For Each objCountry In UnifiedMagento.Tables.DirectoryCountry.List(Me.MAGENTO_CONNECTION.ApiURL, Me.MAGENTO_CONNECTION.SessionID, New String() {})
                     ' Keyed by upper-cased country name. NameValueCollection keys ignore case,
                     ' so a card's "australia" still matches. Two countries sharing a name
@@ -294,7 +291,7 @@ Continue_Line:
                             .is_default_billing = True
                             .is_default_shipping = True
                         End With
-                        Dim intCustAddressID As Integer = UnifiedMagento.Tables.CustomerAddress.Create(Me.MAGENTO_CONNECTION.apiurl, Me.MAGENTO_CONNECTION.sessionid, intCustID, objCustomerAddress)
+                        Dim intCustAddressID As Integer = UnifiedMagento.Tables.CustomerAddress.Create(Me.MAGENTO_CONNECTION.ApiURL, Me.MAGENTO_CONNECTION.SessionID, intCustID, objCustomerAddress)
                         If intCustAddressID > 0 Then
                             Return intCustID
                         Else
@@ -323,7 +320,7 @@ Continue_Line:
     ''' prefixed store customer id into the card identification. Returns False when any card
     ''' could not be matched or stored, and it keeps going through the remaining cards.
     ''' </summary>
-    Protected Function SyncExistingNonMatchesByEmail(ByRef pwProccessWindow As USDBTransfer.ProgressWindow) As Boolean
+    Protected Function SyncExistingNonMatchesByEmail(ByRef pwProgressWindow As USDBTransfer.ProgressWindow) As Boolean
         Try
             Dim GoodToSync As Boolean = True
             Dim rstRecordset As ADODB.Recordset
@@ -334,20 +331,20 @@ Continue_Line:
             Dim tid_field_number As Integer = CType(clCommon.GetReg("EXPORTCUSTOMERS", "custom_text_box", 1), Integer)
 
             MyCustomerCard._ConnectedDatabase = Me.MYOBDB
-            pwProccessWindow.ProcessTask.Text = "Sync Existing Customers - Building list of Magento customers... "
+            pwProgressWindow.ProcessTask.Text = "Sync Existing Customers - Building list of Magento customers... "
             Application.DoEvents()
-            Dim mgCustomer As New UnifiedMagento.Tables.Customer
+            Dim mgCustomer As UnifiedMagento.Tables.Customer
             ' The full store customer list is loaded once, and every card is compared against
             ' all of it.
             Dim mgCustomers() As UnifiedMagento.Tables.Customer = UnifiedMagento.Tables.Customer.List(Me.MAGENTO_CONNECTION.ApiURL, Me.MAGENTO_CONNECTION.SessionID, New String() {})
 
-            pwProccessWindow.ProcessTask.Text = "Sync Existing Customers - Building list of MYOB customers... "
+            pwProgressWindow.ProcessTask.Text = "Sync Existing Customers - Building list of MYOB customers... "
             Application.DoEvents()
             rstRecordset = MyCustomerCard.GetRecords(" WHERE LEFT(CardIdentification, 1) <> '" & Replace(Me.ID_HEADER, "'", "''") & "' AND IsInactive = 'N' AND Address.Email <> '' ", "", True)
-            pwProccessWindow.ProcessTaskProgressBar.Value = 0
-            pwProccessWindow.ProcessTaskProgressBar.Maximum = rstRecordset.RecordCount
+            pwProgressWindow.ProcessTaskProgressBar.Value = 0
+            pwProgressWindow.ProcessTaskProgressBar.Maximum = rstRecordset.RecordCount
 
-            pwProccessWindow.ProcessTask.Text = "Sync Existing Customers - Building list of MYOB customers... "
+            pwProgressWindow.ProcessTask.Text = "Sync Existing Customers - Building list of MYOB customers... "
             Application.DoEvents()
             ' With no qualifying cards there is nothing to export either. RunFunction sees
             ' NoRecordsFound and stops.
@@ -434,16 +431,16 @@ Next_Record:
                 End If
 
                 ' Keeps the bar within its Maximum, which was set from the card count.
-                If pwProccessWindow.ProcessTaskProgressBar.Value < pwProccessWindow.ProcessTaskProgressBar.Maximum Then
-                    pwProccessWindow.ProcessTaskProgressBar.Value += 1
+                If pwProgressWindow.ProcessTaskProgressBar.Value < pwProgressWindow.ProcessTaskProgressBar.Maximum Then
+                    pwProgressWindow.ProcessTaskProgressBar.Value += 1
                 End If
-                pwProccessWindow.ProcessTask.Text = "Sync Existing Customers - Syncing Customers... Succeeded: " & SucceededCount & ", Skipped: " & SkippedCount & ", Failed: " & FailedCount
+                pwProgressWindow.ProcessTask.Text = "Sync Existing Customers - Syncing Customers... Succeeded: " & SucceededCount & ", Skipped: " & SkippedCount & ", Failed: " & FailedCount
                 Application.DoEvents()
 
                 rstRecordset.MoveNext()
             Loop
 
-            pwProccessWindow.ProcessTask.Text = "Sync Existing Customers - Syncing Customers...done"
+            pwProgressWindow.ProcessTask.Text = "Sync Existing Customers - Syncing Customers...done"
             Application.DoEvents()
 
             Return GoodToSync
