@@ -23,8 +23,8 @@ Public Class frmOptions
 
             Dim versioninfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
-            Dim objtemp As New USDBTransfer.Version
-            Dim versioncurrent As USDBTransfer.Version.VersionDef = objtemp.GetLatestVersion("exportcustomers", "extensions")
+            Dim objVersion As New USDBTransfer.Version
+            Dim versioncurrent As USDBTransfer.Version.VersionDef = objVersion.GetLatestVersion("exportcustomers", "extensions")
 
             With versioninfo
                 If .FileMajorPart < versioncurrent.Major Then
@@ -41,7 +41,6 @@ Public Class frmOptions
             If IsCurrent = True Then
                 licence_version.Text = versioninfo.FileVersion
                 licence_version.ForeColor = Color.Black
-                IsCurrent = True
             Else
                 ' sVersion keeps the latest version so licence_version_Click can build the
                 ' download file name.
@@ -92,9 +91,7 @@ Public Class frmOptions
 
     Private Sub licence_version_Click(sender As Object, e As EventArgs) Handles licence_version.Click
         If Not IsCurrent Then
-            Dim sBody As New System.Text.StringBuilder
-            sBody.Append("http://www.vendor.example/updates/extensions/exportcustomers/exportcustomers_" & sVersion.Replace(".", "_") & ".zip")
-            System.Diagnostics.Process.Start(sBody.ToString)
+            System.Diagnostics.Process.Start("http://www.vendor.example/updates/extensions/exportcustomers/exportcustomers_" & sVersion.Replace(".", "_") & ".zip")
         End If
     End Sub
 End Class

@@ -5,7 +5,7 @@ Imports UnifiedMagento.Tables
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The export step with what RunFunction sets after its licence check, reaching its protected jobs.
+''' The export step with what RunFunction sets after its licence check, reaching its protected methods.
 ''' </summary>
 Public Class TestExport
     Inherits clsExportCustomers
